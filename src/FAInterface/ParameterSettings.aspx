@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" Inherits="FAInterface_ParameterSettings" CodeFile="ParameterSettings.aspx.vb" %>
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="FAInterface_ParameterSettings" CodeBehind="ParameterSettings.aspx.vb" %>
 
 <!DOCTYPE html>
 
@@ -41,7 +41,7 @@
            
             </div>
             
-            <asp:UpdatePanel ID="UpdatePanel1" runat="server" style="margin-left: 3px; max-height: 43em; min-height: 40em; overflow: auto;">
+            <asp:UpdatePanel ID="UpdatePanel1" runat="server">
         <ContentTemplate>
             
 <br />
