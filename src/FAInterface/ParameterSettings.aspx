@@ -14,6 +14,7 @@
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.min.css" rel="stylesheet"
         type="text/css" />
+    <script src="../js/ParameterSettings.js" type="text/javascript"></script>
 
 
 </head>
