@@ -600,10 +600,9 @@ Partial Public Class FAInterface_ParameterSettings
                             tr3.Controls.Add(tc3)
                             Table.Controls.Add(tr3)
 
-                            ' These locals have no initializer and are declared inside the For
-                            ' body. In VB they keep their value from one payment type to the next
-                            ' instead of starting as Nothing each time.
-                            Dim OPPCode As String, IPPCode As String, LBPCode As String, PUPCode As String, PBPCode As String, CBPCode As String, UCPCode As String, NSPCode As String, DBPCode As String
+                            ' These locals start as Nothing for each payment type, so each
+                            ' payment type's rows start with no module seen.
+                            Dim OPPCode As String = Nothing, IPPCode As String = Nothing, LBPCode As String = Nothing, PUPCode As String = Nothing, PBPCode As String = Nothing, CBPCode As String = Nothing, UCPCode As String = Nothing, NSPCode As String = Nothing, DBPCode As String = Nothing
 
                             ' RowCount restarts for each payment type because it indexes
                             ' dt_BankPayType, but loopCount does not restart. That keeps the
@@ -656,10 +655,6 @@ Partial Public Class FAInterface_ParameterSettings
                                             CBPCode = POSTINGMOD
                                             tr1.Controls.Add(tc1)
                                         Case "DBP"
-                                            ' DBPCode carries over between payment types, so only
-                                            ' the first DBP row in the whole bank table gets this
-                                            ' label cell. Later DBP rows, in any payment type, get
-                                            ' only the select cell and sit one column to the left.
                                             If POSTINGMOD <> DBPCode Then
                                                 strRep &= "<label style='padding-left: 0px;color:black;'>Doctor's Billing</label>"
                                                 tc1.InnerHtml = strRep
@@ -1056,10 +1051,9 @@ Partial Public Class FAInterface_ParameterSettings
                             tr3.Controls.Add(tc3)
                             Table.Controls.Add(tr3)
 
-                            ' These locals have no initializer and are declared inside the For
-                            ' body, so in VB they keep their value from one payment type to the
-                            ' next.
-                            Dim OPPCode As String, IPPCode As String, LBPCode As String, PUPCode As String, PBPCode As String, CBPCode As String, UCPCode As String, NSPCode As String, DBPCode As String
+                            ' These locals start as Nothing for each payment type, so each
+                            ' payment type's rows start with no module seen.
+                            Dim OPPCode As String = Nothing, IPPCode As String = Nothing, LBPCode As String = Nothing, PUPCode As String = Nothing, PBPCode As String = Nothing, CBPCode As String = Nothing, UCPCode As String = Nothing, NSPCode As String = Nothing, DBPCode As String = Nothing
 
                             ' RowCount restarts for each payment type, but loopCount does not, so
                             ' the IDs stay unique across the whole credit table.
@@ -1119,10 +1113,6 @@ Partial Public Class FAInterface_ParameterSettings
                                             DBPCode = POSTINGMOD
                                             tr1.Controls.Add(tc1)
                                         Case "UCP"
-                                            ' UCPCode carries over between payment types, so only
-                                            ' the first UCP row in the whole credit table gets
-                                            ' this label cell. Later UCP rows get only the select
-                                            ' cell.
                                             If POSTINGMOD <> UCPCode Then
                                                 strRep &= "<label style='padding-left: 0px;color:black;'>UCP</label>"
                                                 tc1.InnerHtml = strRep
