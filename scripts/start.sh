@@ -10,7 +10,7 @@ mkdir -p run
 dotnet build src/App.vbproj -nologo -v quiet
 
 pg_ctlcluster 15 main start 2>/dev/null || true
-su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
+su postgres -c "psql -q -v ON_ERROR_STOP=1" >/dev/null <<'SQL'
 SELECT pg_terminate_backend(pid) FROM pg_stat_activity WHERE datname = 'fainterface' AND pid <> pg_backend_pid();
 DROP DATABASE IF EXISTS fainterface;
 DROP ROLE IF EXISTS fainterface;
@@ -19,13 +19,11 @@ CREATE DATABASE fainterface OWNER fainterface;
 SQL
 cat db/schema.sql stubs/sample-data.sql | PGPASSWORD=fainterface psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U fainterface fainterface >/dev/null
 
-for name in fastcgi nginx; do
-    if [ -f "run/$name.pid" ]; then kill "$(cat "run/$name.pid")" 2>/dev/null || true; rm -f "run/$name.pid"; fi
-done
+pkill -f "fastcgi-mono-server4.exe .*tcp:127.0.0.1:9088" || true
+pkill -f "nginx.* -c stubs/nginx.conf" || true
 sleep 1
 PATH="$root/stubs:$PATH" nohup fastcgi-mono-server4 /applications=/:"$root/src" /socket=tcp:127.0.0.1:9088 \
     >run/fastcgi.log 2>&1 </dev/null &
-echo $! >run/fastcgi.pid
 nginx -p "$root/" -c stubs/nginx.conf
 
 url=http://127.0.0.1:8088/FAInterface/ParameterSettings.aspx
