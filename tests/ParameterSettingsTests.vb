@@ -104,6 +104,19 @@ Public Class ParameterSettingsTests
     End Sub
 
     <Fact>
+    Public Sub WhenTheDatabaseRefusesTheBankRowsTheSaveShowsTheErrorThoughTheCreditRowsSave()
+        Dim page = site.OpenSignedIn()
+        Site.Execute("REVOKE UPDATE ON fa_bank_account FROM CURRENT_USER")
+
+        Dim response = site.Save(page, New Dictionary(Of String, String) From {{"ddlBanac_100", "2002"}, {"ddlcredac_101", "3002"}})
+
+        Dim body = Site.Body(response)
+        Assert.Contains("ShowError('Error','Settings Cannot be Saved.');", body)
+        Assert.DoesNotContain("ShowSuccess();", body)
+        Assert.Equal(3002, CInt(Site.Scalar("SELECT nacc_code FROM fa_credit_account WHERE modules_code = 'UCP' AND postingtype = 'CORP'")))
+    End Sub
+
+    <Fact>
     Public Sub WithoutSigningInTheRequestGoesToSignInAndNothingIsSaved()
         Dim page = site.OpenSignedIn()
         Dim stranger As New Site()

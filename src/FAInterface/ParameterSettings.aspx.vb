@@ -351,7 +351,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
 
 
@@ -374,7 +374,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
 
@@ -395,7 +395,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
 
@@ -416,7 +416,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
 
@@ -437,7 +437,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
 
                                 End If
@@ -458,7 +458,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
                             Case "DBP"
@@ -478,7 +478,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
                             Case "UCP"
@@ -498,7 +498,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
                             Case "NSP"
@@ -518,7 +518,7 @@ Partial Public Class FAInterface_ParameterSettings
                                     If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                         lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                     Else
-                                        lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                        lblacinst.SelectedIndex = 0
                                     End If
                                 End If
                         End Select
@@ -713,7 +713,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -744,7 +744,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -775,7 +775,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -807,7 +807,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -839,7 +839,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -870,7 +870,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -901,7 +901,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -932,7 +932,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -963,7 +963,7 @@ Partial Public Class FAInterface_ParameterSettings
                                                 If DtAC.Rows.Count > 0 And Not IsDBNull(DtAC.Rows(0)("NACC_CODE")) Then
                                                     lblacinst.Value = DtAC.Rows(0)("NACC_CODE")
                                                 Else
-                                                    lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
+                                                    lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
                                             Dim str As String = POSTINGMOD
@@ -1543,12 +1543,12 @@ Partial Public Class FAInterface_ParameterSettings
             objFAD.labopcrac = Ddl_labopcrac.SelectedValue
             ' The parameter settings are written first, then the cash, bank and credit mappings.
             ' Each of those three catches its own errors and returns False, so a failure in one
-            ' does not stop the later ones from running.
+            ' does not stop the later ones from running, and any failure makes the result False.
             Result = _FABLL.SaveParameterSettings(objFAD)
 
-            Result = SaveCashAC()
-            Result = SaveBankAC()
-            Result = SaveCreditAC()
+            Result = SaveCashAC() And Result
+            Result = SaveBankAC() And Result
+            Result = SaveCreditAC() And Result
             Return Result
         Catch ex As Exception
             _genfa.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
