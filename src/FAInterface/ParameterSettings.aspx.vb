@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.IO
 Imports Cylaza.Sysatro.CAS.Domain
 Imports Cylaza.Sysatro.CAS.Core
 Imports System.Web
@@ -232,7 +230,6 @@ Partial Public Class FAInterface_ParameterSettings
         loopCount = 0
         Dim TotalCount As Integer = 0
         strRep = ""
-        Dim Optval As Integer
         Try
             dt_Accounts = _FABLL.GetDrowAccounts()
 
@@ -256,18 +253,13 @@ Partial Public Class FAInterface_ParameterSettings
                 TotalCount = dt_Accounts.Rows.Count
                 While dt_Accounts.Rows.Count <> 0
                     strRep = ""
-                    Dim str2 As String = ""
                     Dim tc1 As New HtmlTableCell
                     tc1 = New HtmlTableCell
 
                     Dim tr1 As New HtmlTableRow
                     Dim POSTINGMOD As String = dt_Accounts.Rows(RowCount)("MODULES_CODE")
-                    Dim HdnCntrl As New HtmlInputHidden
-                    HdnCntrl.ID = "hdnCntrl_" & (loopCount + 100).ToString
 
-                    Dim lblAccts As New HtmlInputHidden
                     If Not IsDBNull(dt_Accounts.Rows(RowCount)("MODULES_CODE")) Then
-                        Dim lblacode As New HtmlTitle
                         ' The same code-to-label mapping appears in all three tables. A code
                         ' outside these nine gets an empty label cell.
                         Select Case POSTINGMOD
@@ -613,7 +605,6 @@ Partial Public Class FAInterface_ParameterSettings
 
                             While dt_BankPayType.Rows.Count <> 0
                                 strRep = ""
-                                Dim str2 As String = ""
                                 Dim tc1 As New HtmlTableCell
                                 tc1 = New HtmlTableCell
 
@@ -716,7 +707,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -747,7 +737,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -778,7 +767,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -810,7 +798,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -842,7 +829,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -873,7 +859,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -904,7 +889,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -935,7 +919,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -966,7 +949,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.SelectedIndex = 0
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModBank)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1015,7 +997,6 @@ Partial Public Class FAInterface_ParameterSettings
         loopCount = 0
         Dim TotalCount As Integer = 0
         strRep = ""
-        Dim PostingCredit As String
         Try
             dt_creditAccounts = _FABLL.GetCreditAccounts()
             dt_creditPaymentType = _FABLL.GetCreditPaymentType()
@@ -1062,18 +1043,13 @@ Partial Public Class FAInterface_ParameterSettings
 
                             While dt_creditPayType.Rows.Count <> 0
                                 strRep = ""
-                                Dim str2 As String = ""
                                 Dim tc1 As New HtmlTableCell
                                 tc1 = New HtmlTableCell
 
                                 Dim tr1 As New HtmlTableRow
                                 Dim POSTINGMOD As String = dt_creditPayType.Rows(RowCount)("MODULES_CODE")
-                                Dim HdnCntrl As New HtmlInputHidden
-                                HdnCntrl.ID = "hdnCntrl_" & (loopCount + 100).ToString
 
-                                Dim lblAccts As New HtmlInputHidden
                                 If Not IsDBNull(dt_creditPayType.Rows(RowCount)("MODULES_CODE")) Then
-                                    Dim lblacode As New HtmlTitle
                                     ' This is the same code-to-label mapping as in the cash and
                                     ' bank tables. A new module code must be added to all three.
                                     Select Case POSTINGMOD
@@ -1169,7 +1145,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            PostingCredit = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1198,7 +1173,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1227,7 +1201,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1257,7 +1230,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1287,7 +1259,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1319,7 +1290,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1351,7 +1321,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1380,7 +1349,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1410,7 +1378,6 @@ Partial Public Class FAInterface_ParameterSettings
                                                     lblacinst.Items.Insert(0, New ListItem("--Select--", 0))
                                                 End If
                                             End If
-                                            Dim str As String = POSTINGMOD
                                             tc1.Controls.Add(HdnModCred)
                                             tc1.Controls.Add(hdndPType)
                                             tc1.Controls.Add(lblacinst)
@@ -1562,10 +1529,8 @@ Partial Public Class FAInterface_ParameterSettings
     ''' </summary>
     Private Function SaveCashAC() As Boolean
         Dim Result As Boolean = True
-        Dim dtacreUpdte As New DataTable
         Dim aCashAc As New List(Of FICashAc)
         Dim Table As New HtmlTable
-        Dim dt1 As New DataTable
         Try
             ' This finds the table by the ID DrowAccounts gave it. When no cash rows were drawn,
             ' the lookup returns Nothing, the next line throws into the catch, and the method
@@ -1606,10 +1571,8 @@ Partial Public Class FAInterface_ParameterSettings
     ''' </summary>
     Private Function SaveBankAC() As Boolean
         Dim Result As Boolean = True
-        Dim dtacreUpdte As New DataTable
         Dim aBankAc As New List(Of FIBankAc)
         Dim Table As New HtmlTable
-        Dim dt1 As New DataTable
         Try
             ' When no bank account rows were drawn, TabBank is absent, the loop line throws into
             ' the catch, and the method returns False.
@@ -1648,10 +1611,8 @@ Partial Public Class FAInterface_ParameterSettings
     ''' </summary>
     Private Function SaveCreditAC() As Boolean
         Dim Result As Boolean = True
-        Dim dtacreUpdte As New DataTable
         Dim aCreditAc As New List(Of FICreditAc)
         Dim Table As New HtmlTable
-        Dim dt1 As New DataTable
         Try
             ' When no credit account rows were drawn, TabCredit is absent, the loop line throws
             ' into the catch, and the method returns False.
