@@ -14,10 +14,9 @@ Partial Public Class FAInterface_ParameterSettings
     Dim _genfa As New GenFunction
 #End Region
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim gen As GenFunction = New GenFunction()
         Try
             ' The session check runs before anything else, on every request.
-            gen.CheckSession()
+            _genfa.CheckSession()
 
             ' Only the first load binds the fixed lists and loads the stored values. On a postback
             ' those lists keep their items and selection through ViewState, and rebinding here
@@ -254,7 +253,6 @@ Partial Public Class FAInterface_ParameterSettings
                 While dt_Accounts.Rows.Count <> 0
                     strRep = ""
                     Dim tc1 As New HtmlTableCell
-                    tc1 = New HtmlTableCell
 
                     Dim tr1 As New HtmlTableRow
                     Dim POSTINGMOD As String = dt_Accounts.Rows(RowCount)("MODULES_CODE")
@@ -606,7 +604,6 @@ Partial Public Class FAInterface_ParameterSettings
                             While dt_BankPayType.Rows.Count <> 0
                                 strRep = ""
                                 Dim tc1 As New HtmlTableCell
-                                tc1 = New HtmlTableCell
 
                                 Dim tr1 As New HtmlTableRow
                                 Dim POSTINGMOD As String = dt_BankPayType.Rows(RowCount)("MODULES_CODE")
@@ -1044,7 +1041,6 @@ Partial Public Class FAInterface_ParameterSettings
                             While dt_creditPayType.Rows.Count <> 0
                                 strRep = ""
                                 Dim tc1 As New HtmlTableCell
-                                tc1 = New HtmlTableCell
 
                                 Dim tr1 As New HtmlTableRow
                                 Dim POSTINGMOD As String = dt_creditPayType.Rows(RowCount)("MODULES_CODE")
@@ -1546,7 +1542,7 @@ Partial Public Class FAInterface_ParameterSettings
                 Dim lb As HtmlSelect = CType(Table.FindControl("lblcashac_" & (i + 100).ToString), HtmlSelect)
                 ' Indices with no module field are left out. These are positions beyond the data
                 ' rows, or rows whose module code built no fields.
-                If CType(Table.FindControl("hdnmod_" & (i + 100).ToString), HtmlInputHidden) IsNot Nothing Then
+                If hm IsNot Nothing Then
                     objCash.PostingType = hp.Value
                     objCash.ModuleCode = hm.Value
                     ' HtmlSelect.Value is the posted selection, so a row left on "--Select--" is
@@ -1588,7 +1584,7 @@ Partial Public Class FAInterface_ParameterSettings
                 Dim lb As HtmlSelect = CType(Table.FindControl("ddlBanac_" & (i + 100).ToString), HtmlSelect)
                 ' Suffixes with no module field are skipped. These are heading-row positions, or
                 ' rows with a module code outside the nine handled ones.
-                If CType(Table.FindControl("hdnmodBa_" & (i + 100).ToString), HtmlInputHidden) IsNot Nothing Then
+                If hm IsNot Nothing Then
                     objBank.PostingType = hp.Value
                     objBank.ModuleCode = hm.Value
                     ' A bank row left on "--Select--" is saved with account code 0.
@@ -1625,7 +1621,7 @@ Partial Public Class FAInterface_ParameterSettings
                 Dim hp As HtmlInputHidden = CType(Table.FindControl("hdnPTypeCr_" & (i + 100).ToString), HtmlInputHidden)
                 Dim hm As HtmlInputHidden = CType(Table.FindControl("hdnmodCr_" & (i + 100).ToString), HtmlInputHidden)
                 Dim lb As HtmlSelect = CType(Table.FindControl("ddlcredac_" & (i + 100).ToString), HtmlSelect)
-                If CType(Table.FindControl("hdnmodCr_" & (i + 100).ToString), HtmlInputHidden) IsNot Nothing Then
+                If hm IsNot Nothing Then
                     objCredit.PostingType = hp.Value
                     objCredit.ModuleCode = hm.Value
                     ' A credit row on "--Select--" saves 0. A credit list with no placeholder
@@ -1680,7 +1676,7 @@ Partial Public Class FAInterface_ParameterSettings
         ' calls in one request each register. The final True adds the script tags whatever
         ' addScriptTag says. Going through ScriptManager lets the script reach the browser on
         ' asynchronous postbacks as well.
-        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & CType(Rnd(1500), String), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
 
     End Sub
 
