@@ -1664,18 +1664,16 @@ Partial Public Class FAInterface_ParameterSettings
     ''' Sends a script block to the browser with the response, using a key that differs on each
     ''' call.
     ''' </summary>
-    Private Sub RunScript(ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)
-        ' Despite its name, addScriptTag adds no tags. When it is True, the script is deferred
-        ' into a jQuery document-ready handler. The callers here pass False, so the script runs as
-        ' soon as its block loads.
-        If addScriptTag = True Then
+    Private Sub RunScript(ByVal Script As String, Optional ByVal onDocumentReady As Boolean = False)
+        ' When onDocumentReady is True, the script is deferred into a jQuery document-ready
+        ' handler. The callers here pass False, so the script runs as soon as its block loads.
+        If onDocumentReady = True Then
             Script = "$(document).ready(function() {   " & Script & "});"
         End If
         ' RegisterClientScriptBlock ignores a second block with the same type and key. The key
         ' therefore joins the current second with Rnd(1500), a value in [0, 1), so that repeated
-        ' calls in one request each register. The final True adds the script tags whatever
-        ' addScriptTag says. Going through ScriptManager lets the script reach the browser on
-        ' asynchronous postbacks as well.
+        ' calls in one request each register. The final True adds the script tags. Going through
+        ' ScriptManager lets the script reach the browser on asynchronous postbacks as well.
         ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
 
     End Sub
