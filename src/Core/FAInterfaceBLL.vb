@@ -38,7 +38,7 @@ Namespace Cylaza.Sysatro.CAS.Core
         End Function
 
         ''' <summary>The cash account row of each module.</summary>
-        Public Function GetDrowAccounts() As DataTable
+        Public Function GetCashAccounts() As DataTable
             Return GetTable("SELECT modules_code AS ""MODULES_CODE"", postingtype AS ""POSTINGTYPE"", nacc_code AS ""NACC_CODE"" FROM fa_cash_account ORDER BY modules_code, postingtype")
         End Function
 

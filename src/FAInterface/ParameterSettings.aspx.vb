@@ -31,9 +31,9 @@ Partial Public Class FAInterface_ParameterSettings
             ' controls created in code are not kept between requests. The save click handler runs
             ' after Page_Load and finds the selects and hidden fields by ID, so moving these calls
             ' inside the IsPostBack test would leave the save with nothing to read.
-            DrowAccounts()
-            DrowBankAccount()
-            DrowCreditAccount()
+            DrawAccounts()
+            DrawBankAccount()
+            DrawCreditAccount()
 
         Catch ex As System.Exception
             ' Errors are logged and not rethrown, so the page still renders with whatever was
@@ -219,7 +219,7 @@ Partial Public Class FAInterface_ParameterSettings
     ''' has a module label cell and a cell holding the module hidden field, the posting type hidden
     ''' field and the account select. The table is placed only when at least one row exists.
     ''' </summary>
-    Private Sub DrowAccounts()
+    Private Sub DrawAccounts()
         Dim dt_Accounts As New DataTable
         Dim strRep As String
         Dim loopCount As Integer
@@ -230,7 +230,7 @@ Partial Public Class FAInterface_ParameterSettings
         Dim TotalCount As Integer = 0
         strRep = ""
         Try
-            dt_Accounts = _FABLL.GetDrowAccounts()
+            dt_Accounts = _FABLL.GetCashAccounts()
 
             If (dt_Accounts.Rows.Count > 0) Then
                 Dim tc2 As New HtmlTableCell
@@ -544,7 +544,7 @@ Partial Public Class FAInterface_ParameterSettings
     ''' row per module that has a bank account for that type. Each row has a label, the module and
     ''' posting type hidden fields, and an account select.
     ''' </summary>
-    Private Sub DrowBankAccount()
+    Private Sub DrawBankAccount()
         Dim dt_BankAccounts As New DataTable
         Dim dt_BankPaymentType As DataTable
         Dim strRep As String
@@ -686,7 +686,7 @@ Partial Public Class FAInterface_ParameterSettings
                                             ' the stored account.
                                             DtAC = dt_BankPayType.Select("MODULES_CODE='OPP'").CopyToDataTable()
                                             ' The column lookup ignores case, so "Postingtype"
-                                            ' reads the same column that DrowAccounts reads as
+                                            ' reads the same column that DrawAccounts reads as
                                             ' "POSTINGTYPE".
                                             hdndPType.Value = DtAC.Rows(0)("Postingtype").ToString
 
@@ -982,7 +982,7 @@ Partial Public Class FAInterface_ParameterSettings
     ''' Builds "TabCredit" the same way as the bank table. The difference is that credit rows are
     ''' grouped by POSTINGTYPE1, and the "--Select--" entry is added only for a stored code of 0.
     ''' </summary>
-    Private Sub DrowCreditAccount()
+    Private Sub DrawCreditAccount()
         Dim dt_creditAccounts As New DataTable
         Dim dt_creditPaymentType As New DataTable
         Dim strRep As String
@@ -1521,19 +1521,19 @@ Partial Public Class FAInterface_ParameterSettings
 
     ''' <summary>
     ''' Reads back each cash row's module, posting type and chosen account by rebuilding the IDs
-    ''' DrowAccounts assigned. It then saves them as one list.
+    ''' DrawAccounts assigned. It then saves them as one list.
     ''' </summary>
     Private Function SaveCashAC() As Boolean
         Dim Result As Boolean = True
         Dim aCashAc As New List(Of FICashAc)
         Dim Table As New HtmlTable
         Try
-            ' This finds the table by the ID DrowAccounts gave it. When no cash rows were drawn,
+            ' This finds the table by the ID DrawAccounts gave it. When no cash rows were drawn,
             ' the lookup returns Nothing, the next line throws into the catch, and the method
             ' returns False.
             Table = CType(Me.PlaceHoldAccounts.FindControl("TabAccount"), HtmlTable)
             ' Table.Controls counts the header row as well as the data rows, so this range always
-            ' reaches the highest suffix DrowAccounts used. For example, three modules give four
+            ' reaches the highest suffix DrawAccounts used. For example, three modules give four
             ' rows, so i runs 0 to 3, suffixes 100 to 102 are found and 103 finds nothing.
             For i As Integer = 0 To Table.Controls.Count - 1
                 Dim objCash As New FICashAc
@@ -1562,7 +1562,7 @@ Partial Public Class FAInterface_ParameterSettings
     End Function
 
     ''' <summary>
-    ''' Reads back each bank row by rebuilding the IDs DrowBankAccount assigned, and saves them as
+    ''' Reads back each bank row by rebuilding the IDs DrawBankAccount assigned, and saves them as
     ''' one list.
     ''' </summary>
     Private Function SaveBankAC() As Boolean
@@ -1602,7 +1602,7 @@ Partial Public Class FAInterface_ParameterSettings
     End Function
 
     ''' <summary>
-    ''' Reads back each credit row by rebuilding the IDs DrowCreditAccount assigned, and saves them
+    ''' Reads back each credit row by rebuilding the IDs DrawCreditAccount assigned, and saves them
     ''' as one list.
     ''' </summary>
     Private Function SaveCreditAC() As Boolean
@@ -1614,7 +1614,7 @@ Partial Public Class FAInterface_ParameterSettings
             ' into the catch, and the method returns False.
             Table = CType(Me.PlaceCreditAccount.FindControl("TabCredit"), HtmlTable)
             ' As in the bank table, the header and payment-type heading rows make the count larger
-            ' than the number of data rows, so every suffix used by DrowCreditAccount falls inside
+            ' than the number of data rows, so every suffix used by DrawCreditAccount falls inside
             ' the range.
             For i As Integer = 0 To Table.Controls.Count - 1
                 Dim objCredit As New FICreditAc
