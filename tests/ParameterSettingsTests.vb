@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports Xunit
 
-''' <summary>The jobs of the Parameter Settings page, through the site on a fresh sample database.</summary>
+''' <summary>The Parameter Settings page: opening, saving and the session check, through the site on a fresh sample database.</summary>
 Public Class ParameterSettingsTests
     Private ReadOnly site As New Site()
 
